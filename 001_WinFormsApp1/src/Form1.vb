@@ -1249,7 +1249,7 @@ L0:
                 RichText2.Text = Header & "Progress rate: " & Progress.ToString("F") & "%" & vbCrLf & "Time spent: " & daystr & SpentTime.ToString("hh\:mm\:ss") & vbCrLf
                 ' Remaining time assumes a constant rate: 10 s for the first 128 of 8192 numbers
                 ' gives 10/128*8064 = 630 s.
-                Dim SpendTime1 As TimeSpan = SpentTime / CDbl(i + 1) * CDbl(Times - i - 1)
+                Dim SpendTime1 As TimeSpan = TimeSpan.FromTicks(SpentTime.Ticks / CDbl(i + 1) * CDbl(Times - i - 1))
                 days = SpentTime.Days
                 daystr = ""
                 If SpendTime1.Days > 0 Then
@@ -1394,8 +1394,8 @@ L0:
         body.Text = messagetext
         message.Body = body
 
-        Dim smtpServer As String = "smtp.lolipop.jp"     'ロリポップ サーバー
-        Dim smtpPort As UInteger = 465    'ポート
+        Dim smtpServer As String = If(Environment.GetEnvironmentVariable("SMTP_SERVER"), "smtp.lolipop.jp")     'ロリポップ サーバー
+        Dim smtpPort As Integer = If(Environment.GetEnvironmentVariable("SMTP_PORT"), "465")    'ポート
         Dim smtpUser As String = "info@collatz-mailer.example"
         Dim smtpPass As String = "YOUR_SMTP_PASSWORD"
         'SMTPで送信(MailKit使用)
