@@ -4,6 +4,10 @@ Imports Xunit
 Public Class BuildTreeTests
     Inherits FormTest
 
+    ' Root 1, Degree 3, Tree height 2: a line a node, with its children after tabs.
+    Shared ReadOnly TreeOfOneToHeightTwo As String() = {"1" & vbTab & "5" & vbTab & "21" & vbTab & "85", "5" & vbTab & "3" & vbTab & "13" & vbTab & "53", "3", "13", "53", "21",
+        "85" & vbTab & "113" & vbTab & "453" & vbTab & "1813", "113", "453", "1813"}
+
     <Fact>
     Sub StartShowsBothTabsAndTheMaxNodeCount()
         Dim tabs As TabControl = Ctl(Of TabControl)("TabControl1")
@@ -41,8 +45,7 @@ Public Class BuildTreeTests
         Assert.Equal("3", Box("Totalmulti3Count"))
         Assert.Equal("1813", Box("MaxOddNumber"))
         Assert.Equal("2", Box("EffectiveTreeHeight"))
-        Assert.Equal({"1" & vbTab & "5" & vbTab & "21" & vbTab & "85", "5" & vbTab & "3" & vbTab & "13" & vbTab & "53", "3", "13", "53", "21",
-                      "85" & vbTab & "113" & vbTab & "453" & vbTab & "1813", "113", "453", "1813"}, LogLines("RichText"))
+        Assert.Equal(TreeOfOneToHeightTwo, LogLines("RichText"))
         Assert.Equal("Go", Box("Gobutton"))
     End Sub
 
@@ -60,8 +63,7 @@ Public Class BuildTreeTests
         Check("ExportCSV", True)
         Assert.False(Ctl(Of CheckBox)("ZelkovaCheck").Checked)
         Grow("1", "3", "2")
-        Assert.Equal({"1" & vbTab & "5" & vbTab & "21" & vbTab & "85", "5" & vbTab & "3" & vbTab & "13" & vbTab & "53", "3", "13", "53", "21",
-                      "85" & vbTab & "113" & vbTab & "453" & vbTab & "1813", "113", "453", "1813"}, ReadExport("CollatzTree.csv"))
+        Assert.Equal(TreeOfOneToHeightTwo, ReadExport("CollatzTree.csv"))
     End Sub
 
     <Fact>
