@@ -118,4 +118,12 @@ Public Class BranchTests
         Box("power") = "200"
         Assert.Equal("127", Box("power"))
     End Sub
+
+    <Fact>
+    Sub ClickingALinkInTheReportShowsIt()
+        Dim report As RichTextBox = Ctl(Of RichTextBox)("RichText2")
+        GetType(RichTextBox).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance) _
+            .Invoke(report, {New LinkClickedEventArgs("https://example.org/FAQ.md#ssl-handshake-exception")})
+        Assert.Equal({"RichText2 LinkClicked: System.Windows.Forms.LinkClickedEventArgs"}, Messages)
+    End Sub
 End Class
