@@ -880,8 +880,8 @@ L0:
             If Not RunFlag Then
                 RichText2.Text = RichText2.Text & node.ToString
                 BranchList.Text = SS
-                OddNumber.Text = Trim(node.ToString)
             End If
+            OddNumber.Text = Trim(node.ToString)
         End If
 
         If NumberStreaming And Not RunFlag Then
@@ -1031,6 +1031,11 @@ L0:
                     MaxDegree = Count
                 End If
                 If Count = 0 Then
+                    If TrancatedStreaming Then
+                        TrancatedStreaming = False
+                        TrancatedStream.Close()
+                        TrancatedStream = Nothing
+                    End If
                     Working = False
                     Return
                 End If
@@ -1110,7 +1115,8 @@ L0:
         Return
 L0:
         MsgBox("ERROR: " & ErrorToString())
-        Resume Next
+        Resume L1
+L1:
         If TrancatedStreaming Then
             TrancatedStreaming = False
             TrancatedStream.Close()

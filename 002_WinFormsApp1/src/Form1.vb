@@ -40,8 +40,8 @@ Public Class Form1
         If gh > Highest7 Then Highest7 = gh
         TotalLoops += cn
 
-        ' Nonzero only when zokugara is odd and its bit length cn is odd.
-        If (zokugara And 1 And cn Mod 2) <> 0 Then
+        ' Only when zokugara is odd; gh is then the power of 2 in its bit length cn, 0 when cn is odd.
+        If (zokugara And 1) <> 0 Then
             Dim w7 = 1
             Do Until cn Mod (2 ^ w7) <> 0
                 w7 += 1
@@ -66,7 +66,7 @@ Public Class Form1
         Try
             SW.WriteLine(a)
         Catch
-            GoTo GoSave
+            Throw
         End Try
 GoCheck:
         zokugara <<= 1
@@ -78,10 +78,10 @@ GoCheck:
 
         If zokugara = 1 Then
             GoTo OKlabel
-        ElseIf zokugara Mod 3 <> 0 OrElse Int(zokugara / 3) Mod 2 = 0 Then
+        ElseIf zokugara Mod 3 <> 0 OrElse (zokugara / 3) Mod 2 = 0 Then
 OKlabel:
             gh = gh + 1
-            Highest7 = gh
+            If gh > Highest7 Then Highest7 = gh
         End If
 
         GoTo GoCheck
@@ -109,9 +109,13 @@ OKlabel:
         message.Body = New TextPart("plain") With {.Text = setd}
 
         '送信する
-        Await ms.ConnectAsync("smtp-mail.outlook.com", 587, MailKit.Security.SecureSocketOptions.StartTlsWhenAvailable)
-        Await ms.AuthenticateAsync("<smtp-user>", "<smtp-password>")
-        Await ms.SendAsync(message)
+        Try
+            Await ms.ConnectAsync("smtp-mail.outlook.com", 587, MailKit.Security.SecureSocketOptions.StartTlsWhenAvailable)
+            Await ms.AuthenticateAsync("<smtp-user>", "<smtp-password>")
+            Await ms.SendAsync(message)
+        Catch ex As Exception
+            MsgBox("ERROR: " & ex.ToString)
+        End Try
         ms.Dispose()
 
     End Sub

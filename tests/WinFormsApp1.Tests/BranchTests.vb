@@ -86,6 +86,14 @@ Public Class BranchTests
     End Sub
 
     <Fact>
+    Sub TruncatedTreeClosesTheExportAtAZeroBranch()
+        Check("ZelkovaCheck", True)
+        Box("BranchList") = "1, 0, "
+        Click("TrancTree")
+        Assert.Equal(1, ReadExport("TrancatedTree.csv").Length)
+    End Sub
+
+    <Fact>
     Sub TruncatedTreeStopsAtAMultipleOfThree()
         Box("BranchList") = "1, 1, 1, "
         Click("TrancTree")
@@ -105,6 +113,20 @@ Public Class BranchTests
         Assert.Equal("17", Box("OddNumber"))
         Assert.Equal("Verify", Box("Running"))
         Assert.True(Ctl(Of Button)("SendMailBut").Enabled)
+    End Sub
+
+    <Fact>
+    Sub VerifyComparesTheRebuiltNumber()
+        ' A number typed into the box during the run gives way to the one rebuilt from the branches.
+        Dim typing As New Timer With {.Interval = 10}
+        AddHandler typing.Tick, Sub() Ctl(Of TextBox)("OddNumber").Text = "1"
+        Box("OddNumber") = "101"
+        Box("power") = "5"
+        typing.Start()
+        Click("Running")
+        typing.Dispose()
+        Assert.Empty(Messages)
+        Assert.Contains("Verification Test Complete !", Box("RichText2"))
     End Sub
 
     <Fact>
