@@ -39,12 +39,11 @@ Public Class Form1
     ''' Files are written as UTF-16 little-endian; StreamWriter writes the byte-order mark at the
     ''' start of each new file.
     ''' </summary>
-    Dim sjisEnc As System.Text.Encoding = System.Text.Encoding.GetEncoding("utf-16") 'use this encoding for reading or writing
+    Dim utf16Enc As System.Text.Encoding = System.Text.Encoding.GetEncoding("utf-16") 'use this encoding for reading or writing
     Dim ZelkovaHeader As String = "番号,性別,氏名,よみ,所属,肩書き,生年月日,没年月日,郵便番号,現住所,本籍地,出生地,電話番号,携帯番号,E-mail,干支,星座,血液型,生没,婚歴,父母,父番号,母番号,続柄,配偶者"
     Public GoonFlag As Boolean = False
     Public StopFlag As Boolean = False
     Public Working As Boolean = False
-    Dim Ulong3 As BigInteger = 3
     Dim ValidNumber As BigInteger = 0
     Dim VoidNumber As BigInteger = 0
     Dim Multi3Count As BigInteger = 0
@@ -188,7 +187,7 @@ L0:
             ' with the node.
             If ZelkovaCheck.Checked Or ExportCSV.Checked Then
                 CollatzStreaming = True
-                CollatzStream = New System.IO.StreamWriter(CollatzFileName, False, sjisEnc)
+                CollatzStream = New System.IO.StreamWriter(CollatzFileName, False, utf16Enc)
                 If ZelkovaCheck.Checked Then
                     CollatzStream.WriteLine(ZelkovaHeader)
                 End If
@@ -356,14 +355,14 @@ L1:
         Dim Pos1 As UInt64 = 0
         ' The first child is (GetEven(N)-1)/3 and each next one is 4*previous+1; all of them reach
         ' N in one odd step. For N=1, D=3 this gives 5, 21, 85.
-        Dim sontu As BigInteger = (GetEven(N) - 1) / 3
+        Dim child As BigInteger = (GetEven(N) - 1) / 3
         ' All D children are computed and listed on this node's line before any recursion. The
         ' plain CSV line therefore holds a node and its children ahead of any grandchild line.
         For Pos1 = 0 To D - 1
             If Pos1 > 0 Then
-                sontu = 4 * sontu + 1
+                child = 4 * child + 1
             End If
-            Nodes(Pos1) = sontu
+            Nodes(Pos1) = child
             ' ValidNumber and WX both grow once per visited node; a mismatch halts at Stop.
             If ValidNumber <> WX Then
                 Stop
@@ -489,11 +488,11 @@ L0:
         If N Mod 3 = 0 Then
             Return 0
         End If
-        Dim ODD As BigInteger = GetEven(N)
-        If ODD = 0 Then
+        Dim even As BigInteger = GetEven(N)
+        If even = 0 Then
             Return 0
         End If
-        N = (ODD - 1) / Ulong3
+        N = (even - 1) / 3
         Dim i As BigInteger
         For i = 1 To pos - 1
             N *= 4
@@ -510,7 +509,7 @@ L0:
             ' start at 5. For N=5 it yields 10, giving 3. A multiple of 3 or zero never passes the
             ' test and loops forever, so every caller returns early on N Mod 3 = 0 first.
             NN *= 2
-        Loop While ((NN - 1) Mod 3) <> 0 Or (NN - 1) / Ulong3 = N
+        Loop While ((NN - 1) Mod 3) <> 0 Or (NN - 1) / 3 = N
         GetEven = NN
     End Function
 
@@ -620,7 +619,7 @@ L0:
                 Stop
             End If
             ChainStreaming = True
-            ChainStream = New System.IO.StreamWriter(ChainFileName, False, sjisEnc)
+            ChainStream = New System.IO.StreamWriter(ChainFileName, False, utf16Enc)
             If ZelkovaCheck.Checked Then
                 ChainStream.WriteLine(ZelkovaHeader)
             End If
@@ -794,7 +793,7 @@ L0:
                 Stop
             End If
             NumberStreaming = True
-            NumberStream = New System.IO.StreamWriter(NumberFileName, False, sjisEnc)
+            NumberStream = New System.IO.StreamWriter(NumberFileName, False, utf16Enc)
             If ZelkovaCheck.Checked Then
                 NumberStream.WriteLine(ZelkovaHeader)
             End If
@@ -956,10 +955,10 @@ L0:
                 RichText2.Text = RichText2.Text & vbTab & child.ToString
                 UpdateTreeHeight2(child)
             End If
-            Dim oya As BigInteger = i + 1
-            Dim kodomo As BigInteger = 1
+            Dim zokugara As BigInteger = i + 1
+            Dim hubo As BigInteger = 1
             If (Not SW Is Nothing) Then
-                ExportZelkovaCsv(SW, Trim(child.ToString), rx, NextOrd, kodomo, oya)
+                ExportZelkovaCsv(SW, Trim(child.ToString), rx, NextOrd, hubo, zokugara)
             End If
             If i + 1 = pos Then
                 odd = child
@@ -1010,7 +1009,7 @@ L0:
                     Stop
                 End If
                 TrancatedStreaming = True
-                TrancatedStream = New System.IO.StreamWriter(TrancatedFileName, False, sjisEnc)
+                TrancatedStream = New System.IO.StreamWriter(TrancatedFileName, False, utf16Enc)
                 If ZelkovaCheck.Checked Then
                     TrancatedStream.WriteLine(ZelkovaHeader)
                 End If
@@ -1068,7 +1067,7 @@ L0:
                 ' Ordinal of the chosen child, taken before DumpSuccessors advances ChildOrd by
                 ' MaxDegree. Root 1, ChildOrd 2 and Count 2 give 3; the children are rows 2 to 4
                 ' and the next ChildOrd is 5.
-                Dim nextNode As BigInteger = ChildOrd + Count - 1
+                Dim ChosenOrd As BigInteger = ChildOrd + Count - 1
                 TruncHeight += 1
                 BigMaxHeight = 0
                 MaxHeightOdd.Text = ""
@@ -1081,7 +1080,7 @@ L0:
                 SS = SS & s & ", "
                 node = NN
                 branch = Count
-                Parent = nextNode
+                Parent = ChosenOrd
                 RichText2.SelectionStart = RichText2.Text.Length
                 RichText2.ScrollToCaret()
                 Application.DoEvents()
