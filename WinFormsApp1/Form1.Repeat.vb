@@ -61,13 +61,7 @@ Public Class Form1
         End If
 
         a = namae + "," + b
-    GoSave:
-
-        Try
-            SW.WriteLine(a)
-        Catch
-            Throw
-        End Try
+        SW.WriteLine(a)
 GoCheck:
         zokugara <<= 1
 

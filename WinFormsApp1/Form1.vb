@@ -78,7 +78,6 @@ Public Class Form1
             Stop
         End If
         On Error GoTo L0
-        Dim PathLength As BigInteger = N
         Dim Count As BigInteger = 0
         ' Counts odd steps, where each pass applies 3N+1 and then strips all factors of 2. N=7
         ' takes 5 passes (7, 11, 17, 13, 5, 1). N of 1 or less returns 0.
@@ -257,7 +256,6 @@ L0:
             daystr1 = Trim(days1.ToString) & "."
         End If
         SpendTime.Text = daystr1 & Trim(SpendTimeSpan.ToString("hh\:mm\:ss"))
-        Dim VN As BigInteger = ValidNumber + VoidNumber
         GoonFlag = False
         Gobutton.Text = "Go"
         If CollatzStreaming Then
@@ -338,8 +336,7 @@ L1:
                 RichText.SelectionStart = RichText.Text.Length
                 RichText.ScrollToCaret()
             End If
-            Dim Now1 As DateTime = Now
-            SpendTimeSpan = Now1 - Starttime1
+            SpendTimeSpan = Now - Starttime1
             days1 = SpendTimeSpan.Days
             daystr1 = ""
             If days1 > 0 Then
@@ -380,8 +377,7 @@ L1:
             If ValidNumber <> WX Then
                 Stop
             End If
-            Dim Now1 As DateTime = Now
-            SpendTimeSpan = Now1 - Starttime1
+            SpendTimeSpan = Now - Starttime1
             days1 = SpendTimeSpan.Days
             daystr1 = ""
             If days1 > 0 Then
@@ -406,8 +402,7 @@ L1:
             RichText.SelectionStart = RichText.Text.Length
             RichText.ScrollToCaret()
         End If
-        Dim Now2 As DateTime = Now
-        SpendTimeSpan = Now2 - Starttime1
+        SpendTimeSpan = Now - Starttime1
         days1 = SpendTimeSpan.Days
         daystr1 = ""
         If days1 > 0 Then
@@ -466,8 +461,7 @@ L0:
         If ValidNumber <> WX Then
             Stop
         End If
-        Dim Now1 As DateTime = Now
-        SpendTimeSpan = Now1 - Starttime1
+        SpendTimeSpan = Now - Starttime1
         Dim days As Integer = SpendTimeSpan.Days
         Dim daystr As String = ""
         If days > 0 Then
@@ -519,7 +513,6 @@ L0:
         If oya = kodomo Then
             Stop
         End If
-        ExportZelkovaCsv = 0
         Dim line1 As String = ""
         Dim Kubetu As String = ",男,"
         ' The second column depends on whether the row ordinal kodomo is a multiple of 3, not on
@@ -627,7 +620,6 @@ L0:
         Dim Parent As BigInteger = 0
         Dim ChildOrd As BigInteger = 0
         Dim Child As BigInteger = odd
-        Dim branch As BigInteger = 0
         If Not RunFlag Then
             RichText2.Text = RichText2.Text & odd.ToString
             If odd > BiggestNumber Then
@@ -1182,7 +1174,6 @@ L1:
 
         Now1 = DateTimeOffset.UtcNow
         Start = DateTime.Now
-        Dim Now0 As DateTime = DateTime.Now
         SpentTime = TimeSpan.Zero
         days = 0
         daystr = ""
