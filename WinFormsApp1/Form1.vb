@@ -1245,13 +1245,13 @@ L1:
                 RichText2.Text = Header & "Progress rate: " & Progress.ToString("F") & "%" & vbCrLf & "Time spent: " & daystr & SpentTime.ToString("hh\:mm\:ss") & vbCrLf
                 ' Remaining time assumes a constant rate: 10 s for the first 128 of 8192 numbers
                 ' gives 10/128*8064 = 630 s.
-                Dim SpendTime1 As TimeSpan = TimeSpan.FromTicks(SpentTime.Ticks / CDbl(i + 1) * CDbl(Times - i - 1))
+                Dim TimeLeft As TimeSpan = TimeSpan.FromTicks(SpentTime.Ticks / CDbl(i + 1) * CDbl(Times - i - 1))
                 days = SpentTime.Days
                 daystr = ""
-                If SpendTime1.Days > 0 Then
-                    daystr = Trim(SpendTime1.Days.ToString) & "."
+                If TimeLeft.Days > 0 Then
+                    daystr = Trim(TimeLeft.Days.ToString) & "."
                 End If
-                RichText2.Text = RichText2.Text & "Time left: " & daystr & SpendTime1.ToString("hh\:mm\:ss") & vbCrLf
+                RichText2.Text = RichText2.Text & "Time left: " & daystr & TimeLeft.ToString("hh\:mm\:ss") & vbCrLf
             End If
             Application.DoEvents()
         Next
